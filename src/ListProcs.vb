@@ -69,14 +69,13 @@ Partial Friend Class ListProcs
 
     Private Sub ReadData()
         Globals.procs = New ArrayList
-        ' The path is relative to the current directory, and the check and the open differ only in
-        ' letter case.
+        ' The path is relative to the current directory, spelled as WriteData writes it.
         If System.IO.File.Exists("Knowns.txt") Then
             Dim s As IO.StreamReader
             Dim l As String
             Dim p As ProcessData
             Try
-                s = New IO.StreamReader("knowns.txt")
+                s = New IO.StreamReader("Knowns.txt")
                 Do
                     l = s.ReadLine
                     ' In VB, Nothing = "" is True, so both end of file and the first blank line
@@ -98,7 +97,7 @@ Partial Friend Class ListProcs
         Dim s As IO.StreamWriter
 
         Try
-            s = New IO.StreamWriter("Knowns.Txt")
+            s = New IO.StreamWriter("Knowns.txt")
             For Each p In Globals.procs
                 ' Only known names are saved, one per line. Unknown entries are rebuilt from the
                 ' running processes on every fill.
@@ -246,22 +245,22 @@ Partial Friend Class ListProcs
                         Return suType
                     End If
                 Next
-                'Finally see if start is set in current user's registry
-                k = Registry.CurrentUser.OpenSubKey("SOFTWARE\MICROSOFT\Windows\CurrentVersion\Run")
-                If Not k Is Nothing Then
-                    arNames = k.GetValueNames
-                    For Each itm In arNames
-                        su = k.GetValue(itm).trim(""""c)
-                        If String.Compare(n, 0, su, 0, n.Length - 1, True) = 0 Then
-                            k.Close()
-                            regLoc = RegLocation.CurrentUser
-                            RegName = itm
-                            suType = StartupType.Registry
-                            Return suType
-                        End If
-                    Next
-                    k.Close()
-                End If
+            End If
+            'Finally see if start is set in current user's registry
+            k = Registry.CurrentUser.OpenSubKey("SOFTWARE\MICROSOFT\Windows\CurrentVersion\Run")
+            If Not k Is Nothing Then
+                arNames = k.GetValueNames
+                For Each itm In arNames
+                    su = k.GetValue(itm).trim(""""c)
+                    If String.Compare(n, 0, su, 0, n.Length - 1, True) = 0 Then
+                        k.Close()
+                        regLoc = RegLocation.CurrentUser
+                        RegName = itm
+                        suType = StartupType.Registry
+                        Return suType
+                    End If
+                Next
+                k.Close()
             End If
 
         End If
@@ -343,14 +342,14 @@ Partial Friend Class ListProcs
                 End While
             End If
             lenLoc = CInt(rdr.BaseStream.Position)
-            If c = 0 Then Return Nothing
             c = rdr.ReadInt32()
-            rdr.ReadBytes(8)
+            If c = 0 Then Return Nothing
+            rdr.ReadBytes(12)
             bytCount = rdr.ReadInt32
             rdr.ReadBytes(4)
             lenTot = rdr.ReadInt32()
-            ' bytCount and lenTot are offsets from lenLoc to two strings, and the result is the
-            ' two joined together.
+            ' bytCount and lenTot are the LinkInfo offsets (at 16 and 24) from lenLoc to the local
+            ' base path and the common path suffix, and the result is the two joined together.
             rdr.BaseStream.Position = lenLoc + bytCount
             ' Strings are read as one byte per character and stop at a NUL or after 257
             ' characters, the size of chrBuff.
