@@ -22,7 +22,10 @@ Friend Class ServiceController
     Sub [Stop]()
         Dim p As Process = ServiceProcess()
         p.Kill()
-        p.WaitForExit()
+        ' A stopped service's process is gone from the process list, not left for its parent to reap.
+        Do While Process.GetProcesses().Any(Function(q) q.Id = p.Id)
+            Threading.Thread.Sleep(100)
+        Loop
     End Sub
 
     Private Function ServiceProcess() As Process
