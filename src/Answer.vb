@@ -197,7 +197,7 @@ N:
                                         End If
                                     Case XmlNodeType.EndElement
                                         If rdr.Name = "td" Then
-                                            Return CBool(txt.ToString())
+                                            Return f
                                         End If
                                 End Select
                             End While

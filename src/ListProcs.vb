@@ -131,6 +131,12 @@ Partial Friend Class ListProcs
         End Try
 
         For Each p In arP
+            Try
+                tmp = p.ProcessName
+            Catch exc As Exception
+                ' A process that has ended since the list was taken has no name to read.
+                Continue For
+            End Try
             'some processes come back without a process name
             '(Idle) for example, implement a work around
             If p.ProcessName <> "System" AndAlso p.ProcessName <> "Idle" Then
@@ -245,6 +251,7 @@ Partial Friend Class ListProcs
                         Return suType
                     End If
                 Next
+                k.Close()
             End If
             'Finally see if start is set in current user's registry
             k = Registry.CurrentUser.OpenSubKey("SOFTWARE\MICROSOFT\Windows\CurrentVersion\Run")
@@ -296,11 +303,14 @@ Partial Friend Class ListProcs
                     SvcName = s
                     SvcDesc = CStr(kn.GetValue("Description"))
                     SvcDisplayName = CStr(kn.GetValue("DisplayName"))
+                    kn.Close()
+                    rk.Close()
                     Return True
                 End If
             End If
             kn.Close()
         Next
+        rk.Close()
         Return False
     End Function
     Private Function GetShortcutInfo(ByVal n As String) As String
@@ -333,7 +343,7 @@ Partial Friend Class ListProcs
             '  get past useless stuff
             rdr.ReadBytes(51)
             '  Deal with that pesky ID List
-            If CStr(bLen) & 1 Then
+            If (bLen And 1) = 1 Then
                 rdr.ReadInt16() 'This int is the length in bytes
                 c = rdr.ReadInt16()
                 While c
@@ -369,6 +379,8 @@ Partial Friend Class ListProcs
         Catch ex As Exception
             MsgBox("Error reading shortcut " & n)
             Return Nothing
+        Finally
+            If Not f Is Nothing Then f.Close()
         End Try
     End Function
     Private Sub ResolveShortcuts()
@@ -378,25 +390,32 @@ Partial Friend Class ListProcs
 
 
         di = New System.IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.StartMenu) & "\Programs\Startup")
-        For Each fi In di.GetFiles("*.lnk")
-            str = GetShortcutInfo(fi.FullName)
-            If Not str Is Nothing Then
-                str = str.ToUpper
-                ' If two shortcuts share a target, the first one wins. The per-user folder is
-                ' scanned first, so it takes precedence over All Users.
-                If StartUps(str) Is Nothing Then _
-                    StartUps.Add(str, fi.FullName)
-            End If
-        Next
+        Try
+            For Each fi In di.GetFiles("*.lnk")
+                str = GetShortcutInfo(fi.FullName)
+                If Not str Is Nothing Then
+                    str = str.ToUpper
+                    ' If two shortcuts share a target, the first one wins. The per-user folder is
+                    ' scanned first, so it takes precedence over All Users.
+                    If StartUps(str) Is Nothing Then _
+                        StartUps.Add(str, fi.FullName)
+                End If
+            Next
+        Catch ex As Exception
+            ' A Startup folder that is missing or cannot be listed holds no shortcuts.
+        End Try
         di = New System.IO.DirectoryInfo("c:\documents and settings\all users\start menu\programs\startup")
-        For Each fi In di.GetFiles("*.lnk")
-            str = GetShortcutInfo(fi.FullName)
-            If Not str Is Nothing Then
-                str = str.ToUpper
-                If StartUps(str) Is Nothing Then _
-                    StartUps.Add(str, fi.FullName)
-            End If
-        Next
+        Try
+            For Each fi In di.GetFiles("*.lnk")
+                str = GetShortcutInfo(fi.FullName)
+                If Not str Is Nothing Then
+                    str = str.ToUpper
+                    If StartUps(str) Is Nothing Then _
+                        StartUps.Add(str, fi.FullName)
+                End If
+            Next
+        Catch ex As Exception
+        End Try
     End Sub
 
 
@@ -458,15 +477,21 @@ Partial Friend Class ListProcs
         If suType = StartupType.Service Then
             sc = New ServiceController(SvcName)
             If sc.CanStop Then sc.Stop()
+            sc.Close()
             regPointer = Registry.LocalMachine.OpenSubKey("system\currentcontrolset\services\" & SvcName, True)
             regPointer.SetValue("Start", 3)
+            regPointer.Close()
             btnRefresh_Click(Nothing, Nothing)
             Exit Sub
         End If
         pd = GetProcess(n)
         ' This uses the last PID FillLBs recorded under this name.
-        proc = Process.GetProcessById(pd.ID)
-        proc.Kill()
+        Try
+            proc = Process.GetProcessById(pd.ID)
+            proc.Kill()
+        Catch ex As ArgumentException
+            ' The process has already ended; its start-up entry is still removed.
+        End Try
         If suType = StartupType.StartupFolder Then
             Try
                 ' A file in a startup folder with no matching shortcut is renamed, not deleted. A

@@ -28,6 +28,10 @@ Friend Class ServiceController
         Loop
     End Sub
 
+    ' It holds no handle to release.
+    Sub Close()
+    End Sub
+
     Private Function ServiceProcess() As Process
         For Each p As Process In Process.GetProcesses
             Try

@@ -11,6 +11,9 @@ Public Class ListTests
         Assert.Contains("lpknown", f.lbProcs.Items.Cast(Of String))
         Assert.Contains("lpunknown", f.lbNew.Items.Cast(Of String))
         Assert.DoesNotContain("lpunknown", f.lbProcs.Items.Cast(Of String))
+        ' With no All Users Startup folder, the window still opens and lists.
+        IO.Directory.Delete(AllUsersStartup)
+        Assert.Contains("lpunknown", ShowForm().lbNew.Items.Cast(Of String))
     End Sub
 
     <Fact>

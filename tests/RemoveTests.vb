@@ -36,7 +36,7 @@ Public Class RemoveTests
             Assert.Equal("LP remove test", f.tbDisplayName.Text)
             ClickAnswering(f.btnKill, DialogResult.Yes)
             Assert.True(p.HasExited)
-            Assert.Equal(3, svc.GetValue("Start"))
+            Assert.Equal(3, Registry.LocalMachine.OpenSubKey("system\currentcontrolset\services\lptest-remove").GetValue("Start"))
         Finally
             Registry.LocalMachine.DeleteSubKeyTree("system\currentcontrolset\services\lptest-remove", False)
         End Try
@@ -45,14 +45,23 @@ Public Class RemoveTests
     <Fact>
     Public Sub RemoveARunValueEndsTheProcessAndDeletesTheValue()
         Dim p = StartProcess("lprun")
+        Dim ended = StartProcess("lprunended")
         Dim run = Registry.CurrentUser.CreateSubKey("SOFTWARE\MICROSOFT\Windows\CurrentVersion\Run")
         Try
             run.SetValue("lptest-remove", p.MainModule.FileName)
-            Remove("lprun", "Remove")
+            run.SetValue("lptest-ended", ended.MainModule.FileName)
+            Dim f = Remove("lprun", "Remove")
             Assert.True(p.HasExited)
             Assert.Null(run.GetValue("lptest-remove"))
+            ' A process that ended after the lists were filled still has its Run value removed.
+            f.lbNew.SelectedItem = "lprunended"
+            ended.Kill()
+            ended.WaitForExit()
+            ClickAnswering(f.btnKill, DialogResult.Yes)
+            Assert.Null(run.GetValue("lptest-ended"))
         Finally
             run.DeleteValue("lptest-remove", False)
+            run.DeleteValue("lptest-ended", False)
         End Try
     End Sub
 
