@@ -90,11 +90,10 @@ Friend Class Answer
                                         txt.Append(t.ToString() & " ")
                                     Case XmlNodeType.EndElement
                                         If rdr.Name = "th" Then
-                                            GoTo N
+                                            Exit While
                                         End If
                                 End Select
                             End While
-N:
                             ' This is a case-insensitive prefix test, so the trailing space and
                             ' any extra header text are ignored.
                             If 0 = String.Compare(txt.ToString(), 0, st, 0, st.Length, True) Then
@@ -168,7 +167,6 @@ N:
                 Select Case rdr.NodeType
                     Case XmlNodeType.Element
                         If rdr.Name = "td" Then
-                            Dim txt As New StringBuilder("")
                             While rdr.Read()
                                 Select Case rdr.NodeType
                                     Case XmlNodeType.Text
@@ -242,7 +240,7 @@ N:
                                                 e = Txt.Replace("  ", " ").Length
                                             End While
                                             ' Desc keeps the trailing space from the last append.
-                                            Desc = CType(Txt.ToString.Clone, String)
+                                            Desc = Txt.ToString()
                                             f = True
                                             ' Drops the first 16 characters, the label and its
                                             ' separator. "Recommendation: Remove it" gives "Remove
