@@ -438,10 +438,10 @@ Partial Friend Class ListProcs
             ' Each GetInfo call loads the next result. This one's fields are shown first, and the
             ' second call only decides whether Next is enabled.
             If atwAnswer.GetInfo() Then
-                tbATWPgm.Text = CStr(atwAnswer.Program.Clone)
-                tbATWCo.Text = CStr(atwAnswer.Company.Clone)
-                tbDesc.Text = CStr(atwAnswer.Description.Clone)
-                tbRecommend.Text = CStr(atwAnswer.Recommendation.Clone)
+                tbATWPgm.Text = atwAnswer.Program
+                tbATWCo.Text = atwAnswer.Company
+                tbDesc.Text = atwAnswer.Description
+                tbRecommend.Text = atwAnswer.Recommendation
                 If atwAnswer.GetInfo() Then
                     btnNext.Enabled = True
                 Else
@@ -636,10 +636,10 @@ Partial Friend Class ListProcs
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNext.Click
-        tbATWPgm.Text = CStr(atwAnswer.Program.Clone)
-        tbATWCo.Text = CStr(atwAnswer.Company.Clone)
-        tbDesc.Text = CStr(atwAnswer.Description.Clone)
-        tbRecommend.Text = CStr(atwAnswer.Recommendation.Clone)
+        tbATWPgm.Text = atwAnswer.Program
+        tbATWCo.Text = atwAnswer.Company
+        tbDesc.Text = atwAnswer.Description
+        tbRecommend.Text = atwAnswer.Recommendation
         If atwAnswer.GetInfo() Then
             btnNext.Enabled = True
         Else
