@@ -536,17 +536,17 @@ Partial Friend Class ListProcs
         ' Besides returning the type, GetStartupType sets suType, RegName, regLoc and the Svc*
         ' fields. RemoveStartUp later acts on whatever this call for the current selection left
         ' there.
-        Dim bKnown As StartupType = GetStartupType(pd.FileName)
+        Dim startup As StartupType = GetStartupType(pd.FileName)
         ' The button caption doubles as its mode. btnKill_Click checks for the exact text "Kill",
         ' so the two captions must stay in step with it.
-        If Not bKnown = StartupType.Unknown Then
+        If Not startup = StartupType.Unknown Then
             btnKill.Text = "Remove"
         Else
             btnKill.Text = "Kill"
         End If
         tbDisplayName.Text = ""
         tbDescription.Text = ""
-        Select Case bKnown
+        Select Case startup
             Case StartupType.Registry
                 rbRegistry.Checked = True
             Case StartupType.Service
