@@ -317,15 +317,13 @@ Partial Friend Class ListProcs
         '  This reads the shortcut information to get the path associated with this
         '  link
         Dim chrBuff(256) As Char
-        Dim ln As Integer
-        Dim bLen As Byte
-        Dim lenLoc As Integer
+        Dim bFlags As Byte
+        Dim linkInfoLoc As Integer
         Dim c As Integer
         Dim fName As String
         Dim dName As String
-        Dim bytCount As Integer
-        Dim lenTot As Integer
-        Dim bytUnk As Byte
+        Dim basePathOffset As Integer
+        Dim suffixOffset As Integer
         Dim rdr As System.IO.BinaryReader
         Dim f As System.IO.FileStream
         Try
@@ -333,17 +331,17 @@ Partial Friend Class ListProcs
             f = New System.IO.FileStream(n, IO.FileMode.Open)
             rdr = New System.IO.BinaryReader(f)
             ' The header is 4+16+1+3+1+51 = 76 bytes before the ID list.
-            ln = rdr.ReadInt32()
+            rdr.ReadInt32()
             '  get to flags
             rdr.ReadBytes(16)
-            bLen = rdr.ReadByte()
+            bFlags = rdr.ReadByte()
             '  get to extra flags on file attributes
             rdr.ReadBytes(3)
-            bytUnk = rdr.ReadByte
+            rdr.ReadByte()
             '  get past useless stuff
             rdr.ReadBytes(51)
             '  Deal with that pesky ID List
-            If (bLen And 1) = 1 Then
+            If (bFlags And 1) = 1 Then
                 rdr.ReadInt16() 'This int is the length in bytes
                 c = rdr.ReadInt16()
                 While c
@@ -351,16 +349,16 @@ Partial Friend Class ListProcs
                     c = rdr.ReadInt16() 'Get the next int.  A 0 count means last ID
                 End While
             End If
-            lenLoc = CInt(rdr.BaseStream.Position)
+            linkInfoLoc = CInt(rdr.BaseStream.Position)
             c = rdr.ReadInt32()
             If c = 0 Then Return Nothing
             rdr.ReadBytes(12)
-            bytCount = rdr.ReadInt32
+            basePathOffset = rdr.ReadInt32
             rdr.ReadBytes(4)
-            lenTot = rdr.ReadInt32()
-            ' bytCount and lenTot are the LinkInfo offsets (at 16 and 24) from lenLoc to the local
-            ' base path and the common path suffix, and the result is the two joined together.
-            rdr.BaseStream.Position = lenLoc + bytCount
+            suffixOffset = rdr.ReadInt32()
+            ' basePathOffset and suffixOffset are the LinkInfo offsets (at 16 and 24) from linkInfoLoc
+            ' to the local base path and the common path suffix, and the result is the two joined.
+            rdr.BaseStream.Position = linkInfoLoc + basePathOffset
             ' Strings are read as one byte per character and stop at a NUL or after 257
             ' characters, the size of chrBuff.
             For c = 0 To chrBuff.Length - 1
@@ -368,7 +366,7 @@ Partial Friend Class ListProcs
                 If chrBuff(c) = ChrW(0) Then Exit For
             Next
             fName = New String(chrBuff, 0, c)
-            rdr.BaseStream.Position = lenLoc + lenTot
+            rdr.BaseStream.Position = linkInfoLoc + suffixOffset
             For c = 0 To chrBuff.Length - 1
                 chrBuff(c) = ChrW(rdr.ReadByte)
                 If chrBuff(c) = ChrW(0) Then Exit For
