@@ -470,14 +470,14 @@ Partial Friend Class ListProcs
         Dim sAllUsers As String
         sFolder = Environment.GetFolderPath(Environment.SpecialFolder.StartMenu) + "\Programs\Startup"
         sAllUsers = "c:\documents and settings\all users\start menu\programs\startup"
-        ' A service is stopped if possible and its Start value is set to 3, which equals
-        ' ServiceStartMode.Manual. Its process is not killed here.
+        ' A service is stopped if possible and its Start value is set to Manual. Its process is not
+        ' killed here.
         If suType = StartupType.Service Then
             sc = New ServiceController(SvcName)
             If sc.CanStop Then sc.Stop()
             sc.Close()
             regPointer = Registry.LocalMachine.OpenSubKey("system\currentcontrolset\services\" & SvcName, True)
-            regPointer.SetValue("Start", 3)
+            regPointer.SetValue("Start", CInt(StartType.Manual))
             regPointer.Close()
             btnRefresh_Click(Nothing, Nothing)
             Exit Sub
