@@ -1,6 +1,6 @@
 Imports System.Net
 
-''' <summary>Jobs 7 and 8: the task-list reference page, served by the stand-in in stubs/tasklist.</summary>
+''' <summary>Details: the task-list reference page, served by the stand-in in stubs/tasklist.</summary>
 Public Class DetailsTests
     Inherits FormTest
 

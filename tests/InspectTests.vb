@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>Job 6: how a selected process starts.</summary>
+''' <summary>How a selected process starts.</summary>
 Public Class InspectTests
     Inherits FormTest
     Private Const RunKey As String = "SOFTWARE\MICROSOFT\Windows\CurrentVersion\Run"

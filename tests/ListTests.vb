@@ -1,4 +1,4 @@
-''' <summary>Jobs 1 to 5: the two lists, Knowns.txt, and Refresh.</summary>
+''' <summary>The two lists, Knowns.txt, and Refresh.</summary>
 Public Class ListTests
     Inherits FormTest
 

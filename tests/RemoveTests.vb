@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>Jobs 9 and 10: Kill, and Remove for each way a process starts.</summary>
+''' <summary>Kill, and Remove for each way a process starts.</summary>
 Public Class RemoveTests
     Inherits FormTest
 
