@@ -466,10 +466,6 @@ Partial Friend Class ListProcs
         Dim pd As ProcessData
         Dim regPointer As RegistryKey
         Dim sc As ServiceController
-        Dim sFolder As String
-        Dim sAllUsers As String
-        sFolder = Environment.GetFolderPath(Environment.SpecialFolder.StartMenu) + "\Programs\Startup"
-        sAllUsers = "c:\documents and settings\all users\start menu\programs\startup"
         ' A service is stopped if possible and its Start value is set to Manual. Its process is not
         ' killed here.
         If suType = StartupType.Service Then
@@ -497,8 +493,7 @@ Partial Friend Class ListProcs
                 If StartUps(pd.FileName.ToUpper) Is Nothing Then
                     Rename(pd.FileName, pd.FileName & ".nonstart")
                 Else
-                    sFolder = StartUps(pd.FileName.ToUpper)
-                    Kill(sFolder)
+                    Kill(StartUps(pd.FileName.ToUpper))
                 End If
             Catch ex As Exception
                 MsgBox("Error attempting to remove " & pd.FileName & " from startup directory")
